@@ -1,0 +1,233 @@
+Imports System.IO
+Imports System.IO.Compression
+
+Public Partial Class Form1
+
+#Region "Global Variables"
+
+    Public Const programmversion As String = "5.0.0.0"
+    Public Const debugversion As String = "5.0.0.0"
+    Public Const debugname As String = "MELVIFEN-Backup-Tool"
+    Public Const debugcopyright As String = "Copyright © Max Mustermann - http://toolsite.example"
+    Public Const debugbeschreibung As String = "MELVIFEN-Backup-Tool by toolsite.example"
+    Public Const debugfirma As String = "MyMELVIFEN-Editing"
+    Public Const debugprodukt As String = "MELVIFEN-Backup-Tool"
+
+#End Region
+#Region "Verzeichnisse / Variablen"
+
+    Dim ini As String
+    Dim ini_name As String
+    Dim prg_dir As String
+    Dim ini_dir As String
+    Dim ini_backup_dir As String
+    Dim programmordnername As String
+    Dim deleteini As String
+
+#End Region
+#Region "Formload - Inizialirung"
+
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim app_data_dir As String
+        Dim tempdir As String
+        Dim deletedir As String
+
+        Me.Text = "MELVIFEN-Backup-Tool by Max Mustermann - http://toolsite.example (Version: " & programmversion & ")"
+        prg_dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        If prg_dir.IndexOf("file:\") > -1 Then
+            prg_dir = prg_dir.Substring(6)
+        End If
+
+        tempdir = "temp"
+        deletedir = prg_dir & "\temp"
+
+        ini_name = "MELVIFEN-Backup-Tool_settings.ini"
+        programmordnername = "toolsite.example MELVIFEN-Backup-Tool"
+        app_data_dir = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+        ini_dir = app_data_dir & "\" & programmordnername
+        ini_backup_dir = ini_dir & "\temp"
+        ini = ini_dir & "\" & ini_name
+        deleteini = prg_dir & "\" & ini_name
+
+        ' Verzeichnisstruktur und Datein anlegen
+        If Not System.IO.File.Exists(ini) Then
+            If Not Directory.Exists(ini_dir) Then
+                Directory.CreateDirectory(ini_dir)
+            End If
+            If Not Directory.Exists(ini_backup_dir) Then
+                Directory.CreateDirectory(ini_backup_dir)
+            End If
+        End If
+    End Sub
+
+#End Region
+#Region "Backuperstellung"
+
+    Private Sub Fhldirdialog_tag_check(ByVal tag As String, ByVal o As String, ByVal v As String)
+        Dim ignore As Boolean
+        Dim ph As String
+        ph = o + "\" + programmordnername
+        ' The triple backslash is collapsed first so that the double pass leaves a single one,
+        ' e.g. o = "C:\" gives "C:\\toolsite..." and then "C:\toolsite...".
+        ph = ph.Replace("\\\", "\\")
+        ph = ph.Replace("\\", "\")
+
+        Dim p2 As String
+        Dim p2_1 As String
+        Dim p2_2 As String
+        ' Separators become "|" so the path can be matched against node text, e.g. "C:\a/b" gives
+        ' "C||a|b".
+        p2_1 = v.Replace("\", "|")
+        p2_2 = p2_1.Replace("/", "|")
+        p2 = p2_2.Replace(":", "|")
+
+        For Each node As TreeNode In TreeView.Nodes()
+            ' An exact match is checked and ends the scan of the top-level nodes.
+            If node.Text = ph Then
+                Fhldirdialog_node_check(tag, node)
+                Exit For
+            End If
+
+            ' Under a matching drive root every child gets checked, and a child equal to p2 stops
+            ' the second pass below.
+            If node.Text = Path.GetPathRoot(ph) Then
+                For Each node2 As TreeNode In node.Nodes()
+                    Fhldirdialog_node_check(tag, node2)
+
+                    If node2.Text = p2 Then
+                        ignore = True
+                    End If
+                Next
+            End If
+        Next
+
+        If ignore = False Then
+            ' The second pass runs only when ph is the parent folder of ini_dir.
+            If ph = Path.GetDirectoryName(ini_dir) Then
+                For Each node As TreeNode In TreeView.Nodes()
+                    If node.Text = p2 Then
+                        Fhldirdialog_node_check(tag, node)
+                    End If
+                Next
+            End If
+        End If
+    End Sub
+
+    Private Sub Fhldirdialog_node_check(ByVal tag As String, ByVal node As System.Windows.Forms.TreeNode)
+        Dim aktuellenode As TreeNode
+        aktuellenode = node
+        aktuellenode.Checked = True
+    End Sub
+
+    Private Sub TreeView_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView.AfterSelect
+    End Sub
+
+    Private Sub backupbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles makebackupbutton.Click
+        ' The date and time parts are not zero-padded, so a single-digit day or minute appears as
+        ' one digit.
+        dateiauswahldialog.FileName = "Backup" & DateTime.Now.Day & "." & DateTime.Now.Month & "." & DateTime.Now.Year & "_" & DateTime.Now.Hour & "-" & DateTime.Now.Minute & ".zip"
+        If dateiauswahldialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            ' The settings copy and the temp cleanup must finish before the program folder is
+            ' zipped, or the archive would hold the wrong files.
+            Fhlbackupcheck()
+            Backupini()
+            deletetempdir()
+
+            Dim Dateizip = dateiauswahldialog.FileName
+            Dim subdir As DirectoryInfo
+            subdir = New DirectoryInfo(prg_dir)
+            ' The contents of prg_dir go in without a base folder, so a restore extracts straight
+            ' into prg_dir. This call throws if the chosen file already exists.
+            ZipFile.CreateFromDirectory(subdir.FullName, Dateizip, CompressionLevel.Fastest, False)
+            MessageBox.Show("Backup erstellt")
+        End If
+    End Sub
+
+#End Region
+#Region "Melvifen bearbeiten"
+
+    Private Sub fhlediting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles myfhleditingbutton.Click
+        Backupini()
+        Fhlconfigcheck()
+        MessageBox.Show("toolsite.example Konfigurationsdatei wurde erzeugt", "Bearbeitung von toolsite.example", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+    End Sub
+
+#End Region
+#Region "Restore"
+
+    Private Sub importbackupbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles importbackupbutton.Click
+        If dateiauswahldialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
+        Dim Dateizip = dateiauswahldialog1.FileName
+        ' The old settings file is removed so any copy found after extraction comes from the
+        ' archive.
+        deleteini = prg_dir & "\" & ini_name
+        If File.Exists(deleteini) Then
+            File.Delete(deleteini)
+        End If
+        deletetempdir()
+        Dim oldpath As String = Environment.CurrentDirectory
+
+        Try
+            ' Extraction errors are swallowed; whether the settings file exists afterwards decides
+            ' what happens next.
+            ZipFile.ExtractToDirectory(Dateizip, prg_dir)
+        Catch
+        Finally
+            Directory.SetCurrentDirectory(oldpath)
+        End Try
+
+        'Kopieren der wichtigen dateien
+        If File.Exists(deleteini) Then
+            ' Versuchen, die Datei in den angegebenen Pfad zu kopieren.
+            Try
+                ' Overwrite is on, so the archived settings replace the ones in the application
+                ' data folder.
+                System.IO.File.Copy(deleteini, ini, True)
+            Catch copyError As IO.IOException
+                Console.WriteLine(copyError.Message)
+            End Try
+        End If
+
+        deletetempdir()
+
+        'Lesen der Datei
+        If System.IO.File.Exists(ini) = True Then
+            CheckForIllegalCrossThreadCalls = False
+            restoreini()
+            TreeView.Visible = True
+
+            Dim var As Integer
+            var = MessageBox.Show(" Was du willst du wieder her stellen?", TreeView.Text, MessageBoxButtons.YesNo)
+
+            If var = DialogResult.No Then
+                TreeView.Visible = False
+            Else
+                deleteini = prg_dir & "\" & ini_name
+                If File.Exists(deleteini) Then
+                    File.Delete(deleteini)
+                End If
+
+                Dim deleteinibackup As String
+                deleteinibackup = ini_backup_dir & "\" & ini_name
+                If File.Exists(deleteinibackup) Then
+                    File.Delete(deleteinibackup)
+                End If
+
+                MessageBox.Show("Wiederherstellung wurde Abgebrochen")
+            End If
+        Else
+            MessageBox.Show("Restore der .ini Datei ist Fehlgeschlagen")
+        End If
+    End Sub
+
+#End Region
+#Region "Hilfebutton"
+
+    Private Sub helpbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles helpbutton.Click
+        Hilfe.Show()
+    End Sub
+
+#End Region
+End Class
