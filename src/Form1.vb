@@ -37,6 +37,9 @@ Public Partial Class Form1
         If prg_dir.IndexOf("file:\") > -1 Then
             prg_dir = prg_dir.Substring(6)
         End If
+        If prg_dir.IndexOf("file:/") > -1 Then
+            prg_dir = prg_dir.Substring(5)
+        End If
 
         tempdir = "temp"
         deletedir = prg_dir & "\temp"
@@ -137,7 +140,8 @@ Public Partial Class Form1
             Dim subdir As DirectoryInfo
             subdir = New DirectoryInfo(prg_dir)
             ' The contents of prg_dir go in without a base folder, so a restore extracts straight
-            ' into prg_dir. This call throws if the chosen file already exists.
+            ' into prg_dir.
+            File.Delete(Dateizip)
             ZipFile.CreateFromDirectory(subdir.FullName, Dateizip, CompressionLevel.Fastest, False)
             MessageBox.Show("Backup erstellt")
         End If
@@ -145,6 +149,32 @@ Public Partial Class Form1
 
 #End Region
 #Region "Melvifen bearbeiten"
+
+    Private Sub Fhlconfigcheck()
+        If Not Directory.Exists(ini_dir) Then
+            Directory.CreateDirectory(ini_dir)
+        End If
+        File.WriteAllLines(ini, {"prg_dir=" & prg_dir, "ini_dir=" & ini_dir})
+    End Sub
+
+    Private Sub Fhlbackupcheck()
+        If Not File.Exists(ini) Then
+            Fhlconfigcheck()
+        End If
+    End Sub
+
+    Private Sub Backupini()
+        If File.Exists(ini) Then
+            File.Copy(ini, prg_dir & "\" & ini_name, True)
+            File.Copy(ini, ini_backup_dir & "\" & ini_name, True)
+        End If
+    End Sub
+
+    Private Sub deletetempdir()
+        If Directory.Exists(prg_dir & "\temp") Then
+            Directory.Delete(prg_dir & "\temp", True)
+        End If
+    End Sub
 
     Private Sub fhlediting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles myfhleditingbutton.Click
         Backupini()
@@ -171,8 +201,16 @@ Public Partial Class Form1
 
         Try
             ' Extraction errors are swallowed; whether the settings file exists afterwards decides
-            ' what happens next.
-            ZipFile.ExtractToDirectory(Dateizip, prg_dir)
+            ' what happens next. Entries whose file is already in prg_dir are left as they are.
+            Using archiv = ZipFile.OpenRead(Dateizip)
+                For Each eintrag As ZipArchiveEntry In archiv.Entries
+                    Dim ziel As String = Path.Combine(prg_dir, eintrag.FullName)
+                    Directory.CreateDirectory(Path.GetDirectoryName(ziel))
+                    If eintrag.Name <> "" AndAlso Not File.Exists(ziel) Then
+                        eintrag.ExtractToFile(ziel)
+                    End If
+                Next
+            End Using
         Catch
         Finally
             Directory.SetCurrentDirectory(oldpath)
@@ -201,9 +239,10 @@ Public Partial Class Form1
             Dim var As Integer
             var = MessageBox.Show(" Was du willst du wieder her stellen?", TreeView.Text, MessageBoxButtons.YesNo)
 
-            If var = DialogResult.No Then
+            If var = DialogResult.Yes Then
                 TreeView.Visible = False
             Else
+                TreeView.Visible = False
                 deleteini = prg_dir & "\" & ini_name
                 If File.Exists(deleteini) Then
                     File.Delete(deleteini)
@@ -220,6 +259,23 @@ Public Partial Class Form1
         Else
             MessageBox.Show("Restore der .ini Datei ist Fehlgeschlagen")
         End If
+    End Sub
+
+    Private Sub restoreini()
+        TreeView.Nodes.Clear()
+        For Each zeile As String In File.ReadAllLines(ini)
+            If zeile.IndexOf("=") > 0 Then
+                Dim tag As String = zeile.Substring(0, zeile.IndexOf("="))
+                Dim ordner As String = zeile.Substring(zeile.IndexOf("=") + 1)
+                Dim wurzel As String = Path.GetPathRoot(ordner)
+                If Not TreeView.Nodes.ContainsKey(wurzel) Then
+                    TreeView.Nodes.Add(wurzel, wurzel)
+                End If
+                TreeView.Nodes(wurzel).Nodes.Add(ordner.Replace("\", "|").Replace("/", "|").Replace(":", "|"))
+                Fhldirdialog_tag_check(tag, Path.GetDirectoryName(ini_dir), ordner)
+            End If
+        Next
+        TreeView.ExpandAll()
     End Sub
 
 #End Region
