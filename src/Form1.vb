@@ -151,9 +151,7 @@ Public Partial Class Form1
 #Region "Melvifen bearbeiten"
 
     Private Sub Fhlconfigcheck()
-        If Not Directory.Exists(ini_dir) Then
-            Directory.CreateDirectory(ini_dir)
-        End If
+        Directory.CreateDirectory(ini_dir)
         File.WriteAllLines(ini, {"prg_dir=" & prg_dir, "ini_dir=" & ini_dir})
     End Sub
 
@@ -239,10 +237,8 @@ Public Partial Class Form1
             Dim var As Integer
             var = MessageBox.Show(" Was du willst du wieder her stellen?", TreeView.Text, MessageBoxButtons.YesNo)
 
-            If var = DialogResult.Yes Then
-                TreeView.Visible = False
-            Else
-                TreeView.Visible = False
+            TreeView.Visible = False
+            If var = DialogResult.No Then
                 deleteini = prg_dir & "\" & ini_name
                 If File.Exists(deleteini) Then
                     File.Delete(deleteini)
