@@ -105,8 +105,8 @@ Public Partial Class Form1
         Next
 
         If ignore = False Then
-            ' The second pass runs only when ph is the parent folder of ini_dir.
-            If ph = Path.GetDirectoryName(ini_dir) Then
+            ' The second pass runs only when o is the parent folder of ini_dir.
+            If o = Path.GetDirectoryName(ini_dir) Then
                 For Each node As TreeNode In TreeView.Nodes()
                     If node.Text = p2 Then
                         Fhldirdialog_node_check(tag, node)
@@ -229,7 +229,7 @@ Public Partial Class Form1
         deletetempdir()
 
         'Lesen der Datei
-        If System.IO.File.Exists(ini) = True Then
+        If System.IO.File.Exists(deleteini) = True Then
             CheckForIllegalCrossThreadCalls = False
             restoreini()
             TreeView.Visible = True

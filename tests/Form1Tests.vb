@@ -127,6 +127,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub WiederherstellenOhneZipMeldetFehler()
+        Klicke(form.myfhleditingbutton)
         File.WriteAllText(ablage & "/kaputt.zip", "kein zip")
         Wiederherstellen(ablage & "/kaputt.zip", DialogResult.OK)
         Assert.Contains("Restore der .ini Datei ist Fehlgeschlagen", meldungen)
