@@ -151,7 +151,6 @@ Public Partial Class Form1
 #Region "Melvifen bearbeiten"
 
     Private Sub Fhlconfigcheck()
-        Directory.CreateDirectory(ini_dir)
         File.WriteAllLines(ini, {"prg_dir=" & prg_dir, "ini_dir=" & ini_dir})
     End Sub
 
@@ -163,7 +162,7 @@ Public Partial Class Form1
 
     Private Sub Backupini()
         If File.Exists(ini) Then
-            File.Copy(ini, prg_dir & "\" & ini_name, True)
+            File.Copy(ini, deleteini, True)
             File.Copy(ini, ini_backup_dir & "\" & ini_name, True)
         End If
     End Sub
