@@ -29,8 +29,6 @@ Public Partial Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim app_data_dir As String
-        Dim tempdir As String
-        Dim deletedir As String
 
         Me.Text = "MELVIFEN-Backup-Tool by Max Mustermann - http://toolsite.example (Version: " & programmversion & ")"
         prg_dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
@@ -40,9 +38,6 @@ Public Partial Class Form1
         If prg_dir.IndexOf("file:/") > -1 Then
             prg_dir = prg_dir.Substring(5)
         End If
-
-        tempdir = "temp"
-        deletedir = prg_dir & "\temp"
 
         ini_name = "MELVIFEN-Backup-Tool_settings.ini"
         programmordnername = "toolsite.example MELVIFEN-Backup-Tool"
@@ -76,13 +71,9 @@ Public Partial Class Form1
         ph = ph.Replace("\\", "\")
 
         Dim p2 As String
-        Dim p2_1 As String
-        Dim p2_2 As String
         ' Separators become "|" so the path can be matched against node text, e.g. "C:\a/b" gives
         ' "C||a|b".
-        p2_1 = v.Replace("\", "|")
-        p2_2 = p2_1.Replace("/", "|")
-        p2 = p2_2.Replace(":", "|")
+        p2 = v.Replace("\", "|").Replace("/", "|").Replace(":", "|")
 
         For Each node As TreeNode In TreeView.Nodes()
             ' An exact match is checked and ends the scan of the top-level nodes.
@@ -117,9 +108,7 @@ Public Partial Class Form1
     End Sub
 
     Private Sub Fhldirdialog_node_check(ByVal tag As String, ByVal node As System.Windows.Forms.TreeNode)
-        Dim aktuellenode As TreeNode
-        aktuellenode = node
-        aktuellenode.Checked = True
+        node.Checked = True
     End Sub
 
     Private Sub TreeView_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView.AfterSelect
@@ -137,12 +126,10 @@ Public Partial Class Form1
             deletetempdir()
 
             Dim Dateizip = dateiauswahldialog.FileName
-            Dim subdir As DirectoryInfo
-            subdir = New DirectoryInfo(prg_dir)
             ' The contents of prg_dir go in without a base folder, so a restore extracts straight
             ' into prg_dir.
             File.Delete(Dateizip)
-            ZipFile.CreateFromDirectory(subdir.FullName, Dateizip, CompressionLevel.Fastest, False)
+            ZipFile.CreateFromDirectory(prg_dir, Dateizip, CompressionLevel.Fastest, False)
             MessageBox.Show("Backup erstellt")
         End If
     End Sub
