@@ -61,34 +61,34 @@ Public Partial Class Form1
 #End Region
 #Region "Backuperstellung"
 
-    Private Sub Fhldirdialog_tag_check(ByVal tag As String, ByVal o As String, ByVal v As String)
+    Private Sub Fhldirdialog_tag_check(ByVal tag As String, ByVal app_data_dir As String, ByVal ordner As String)
         Dim ignore As Boolean
-        Dim ph As String
-        ph = o + "\" + programmordnername
+        Dim programmordnerpfad As String
+        programmordnerpfad = app_data_dir + "\" + programmordnername
         ' The triple backslash is collapsed first so that the double pass leaves a single one,
-        ' e.g. o = "C:\" gives "C:\\toolsite..." and then "C:\toolsite...".
-        ph = ph.Replace("\\\", "\\")
-        ph = ph.Replace("\\", "\")
+        ' e.g. app_data_dir = "C:\" gives "C:\\toolsite..." and then "C:\toolsite...".
+        programmordnerpfad = programmordnerpfad.Replace("\\\", "\\")
+        programmordnerpfad = programmordnerpfad.Replace("\\", "\")
 
-        Dim p2 As String
+        Dim knotentext As String
         ' Separators become "|" so the path can be matched against node text, e.g. "C:\a/b" gives
         ' "C||a|b".
-        p2 = v.Replace("\", "|").Replace("/", "|").Replace(":", "|")
+        knotentext = ordner.Replace("\", "|").Replace("/", "|").Replace(":", "|")
 
         For Each node As TreeNode In TreeView.Nodes()
             ' An exact match is checked and ends the scan of the top-level nodes.
-            If node.Text = ph Then
+            If node.Text = programmordnerpfad Then
                 Fhldirdialog_node_check(tag, node)
                 Exit For
             End If
 
-            ' Under a matching drive root every child gets checked, and a child equal to p2 stops
-            ' the second pass below.
-            If node.Text = Path.GetPathRoot(ph) Then
+            ' Under a matching drive root every child gets checked, and a child equal to knotentext
+            ' stops the second pass below.
+            If node.Text = Path.GetPathRoot(programmordnerpfad) Then
                 For Each node2 As TreeNode In node.Nodes()
                     Fhldirdialog_node_check(tag, node2)
 
-                    If node2.Text = p2 Then
+                    If node2.Text = knotentext Then
                         ignore = True
                     End If
                 Next
@@ -96,10 +96,10 @@ Public Partial Class Form1
         Next
 
         If ignore = False Then
-            ' The second pass runs only when o is the parent folder of ini_dir.
-            If o = Path.GetDirectoryName(ini_dir) Then
+            ' The second pass runs only when app_data_dir is the parent folder of ini_dir.
+            If app_data_dir = Path.GetDirectoryName(ini_dir) Then
                 For Each node As TreeNode In TreeView.Nodes()
-                    If node.Text = p2 Then
+                    If node.Text = knotentext Then
                         Fhldirdialog_node_check(tag, node)
                     End If
                 Next
@@ -220,11 +220,11 @@ Public Partial Class Form1
             restoreini()
             TreeView.Visible = True
 
-            Dim var As Integer
-            var = MessageBox.Show(" Was du willst du wieder her stellen?", TreeView.Text, MessageBoxButtons.YesNo)
+            Dim antwort As DialogResult
+            antwort = MessageBox.Show(" Was du willst du wieder her stellen?", TreeView.Text, MessageBoxButtons.YesNo)
 
             TreeView.Visible = False
-            If var = DialogResult.No Then
+            If antwort = DialogResult.No Then
                 deleteini = prg_dir & "\" & ini_name
                 If File.Exists(deleteini) Then
                     File.Delete(deleteini)
