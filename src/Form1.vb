@@ -82,8 +82,8 @@ Public Partial Class Form1
                 Exit For
             End If
 
-            ' Under a matching drive root every child gets checked, and a child equal to knotentext
-            ' stops the second pass below.
+            ' Under a matching drive root every child gets checked; a child equal to knotentext stops
+            ' the second pass below.
             If node.Text = Path.GetPathRoot(programmordnerpfad) Then
                 For Each node2 As TreeNode In node.Nodes()
                     Fhldirdialog_node_check(tag, node2)
